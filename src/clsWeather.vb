@@ -74,9 +74,9 @@ Public Class clsWeather
         Dim WeatherImage As String = Regex.Match(PartTextXML, "\s*=\s*(?:""(?<1>[^""]*)""|(?<1>\S+))").Value
         Dim weatherImg As String = WeatherImage.Split("="c)(1).Replace("""", "")
         Dim dot_indx As Integer = weatherImg.IndexOf(".gif")
-        ' Takes the two characters before ".gif" and trims "/", so ".../28.gif" gives "28" and
-        ' ".../5.gif" gives "/5" then "5". Without ".gif", IndexOf is -1 and Substring throws.
-        Dim CodeSetional As String = weatherImg.Substring(dot_indx - 2, 2).TrimStart("/"c)
+        ' Takes the file name before ".gif", so ".../28.gif" gives "28" and ".../3200.gif" gives
+        ' "3200". Without ".gif", IndexOf is -1 and Substring throws.
+        Dim CodeSetional As String = IO.Path.GetFileName(weatherImg.Substring(0, dot_indx))
         Return CodeSetional
 
     End Function
@@ -163,18 +163,19 @@ Public Class clsWeather
         Dim WeatherImage As String = Regex.Match(PartTextXML, "\s*=\s*(?:""(?<1>[^""]*)""|(?<1>\S+))").Value
         Dim weatherImg As String = WeatherImage.Split("="c)(1).Replace("""", "")
         Dim TempPath = My.Computer.FileSystem.SpecialDirectories.Temp
-        Dim WebClient As New System.Net.WebClient
-        Dim file As String = TempPath + "\" + System.IO.Path.GetFileName(weatherImg)
-        ' An existing icon is deleted before downloading. If the delete fails, nothing is
-        ' downloaded and the old file's path is still returned.
-        If System.IO.File.Exists(file) = True Then
-            If Delete(file) = True Then
+        Using WebClient As New System.Net.WebClient
+            Dim file As String = TempPath + "\" + System.IO.Path.GetFileName(weatherImg)
+            ' An existing icon is deleted before downloading. If the delete fails, nothing is
+            ' downloaded and the old file's path is still returned.
+            If System.IO.File.Exists(file) = True Then
+                If Delete(file) = True Then
+                    WebClient.DownloadFile(weatherImg, file)
+                End If
+            Else
                 WebClient.DownloadFile(weatherImg, file)
             End If
-        Else
-            WebClient.DownloadFile(weatherImg, file)
-        End If
-        Return file
+            Return file
+        End Using
 
     End Function
 
@@ -232,10 +233,10 @@ Public Class clsWeather
         Dim weather_case As String
         Dim w As String = GetWeather()
         w = w.ToLower()
-        ' Only the first word survives the space cut, so text="partly cloudy" yields "Partly".
+        ' The value is cut at its closing quote, so text="partly cloudy" yields "Partly cloudy".
         Dim indx = w.IndexOf("text")
         Dim tmp = w.Substring(indx)
-        Dim indxSpace As Integer = tmp.IndexOf(" ")
+        Dim indxSpace As Integer = tmp.IndexOf("""", tmp.IndexOf("""") + 1)
         Dim s As String = tmp.Substring(0, indxSpace)
         weather_case = s
         Return FormatString(weather_case.Split("="c)(1).Replace("""", ""))

@@ -14,7 +14,7 @@ Public Class WeatherTests
             CType(form.Controls("btnGet"), Button).PerformClick()
             Dim shown = Function(name As String) form.Controls(name).Text
             Assert.Equal("Day: " & Date.Today.ToString("ddd", Globalization.CultureInfo.InvariantCulture), shown("lblDay"))
-            Assert.Equal("Weather: Mostly", shown("lblCase"))
+            Assert.Equal("Weather: Mostly cloudy", shown("lblCase"))
             Assert.Equal("Low: 9", shown("lblLow"))
             Assert.Equal("High: 14", shown("lblHigh"))
             Assert.Equal("Wind: 14", shown("lblWind"))
@@ -32,7 +32,8 @@ Public Class WeatherTests
     End Sub
 
     <Fact>
-    Public Sub GetImageReplacesTheIconThatIsThereAndOneDigitCodesLoseTheirSlash()
+    Public Sub GetImageReplacesTheIconThatIsThereAndCodesKeepAllTheirDigits()
+        Assert.Equal("3200", New clsWeather("99501", "f").GetWeatherCode())
         Dim weather As New clsWeather("60601", "f")
         Assert.Equal("5", weather.GetWeatherCode())
         Dim icon As String = weather.GetImage()
