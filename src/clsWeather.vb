@@ -76,8 +76,7 @@ Public Class clsWeather
         Dim dot_indx As Integer = weatherImg.IndexOf(".gif")
         ' Takes the file name before ".gif", so ".../28.gif" gives "28" and ".../3200.gif" gives
         ' "3200". Without ".gif", IndexOf is -1 and Substring throws.
-        Dim CodeSetional As String = IO.Path.GetFileName(weatherImg.Substring(0, dot_indx))
-        Return CodeSetional
+        Return IO.Path.GetFileName(weatherImg.Substring(0, dot_indx))
 
     End Function
 
