@@ -235,8 +235,8 @@ Public Class clsWeather
         ' The value is cut at its closing quote, so text="partly cloudy" yields "Partly cloudy".
         Dim indx = w.IndexOf("text")
         Dim tmp = w.Substring(indx)
-        Dim indxSpace As Integer = tmp.IndexOf("""", tmp.IndexOf("""") + 1)
-        Dim s As String = tmp.Substring(0, indxSpace)
+        Dim indxQuote As Integer = tmp.IndexOf("""", tmp.IndexOf("""") + 1)
+        Dim s As String = tmp.Substring(0, indxQuote)
         weather_case = s
         Return FormatString(weather_case.Split("="c)(1).Replace("""", ""))
 
