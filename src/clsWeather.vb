@@ -194,8 +194,7 @@ Public Class clsWeather
         Dim indx = w.IndexOf("low")
         Dim tmp = w.Substring(indx)
         Dim indxSpace As Integer = tmp.IndexOf(" ")
-        Dim s As String = tmp.Substring(0, indxSpace)
-        low_str = s
+        low_str = tmp.Substring(0, indxSpace)
         Return low_str.Split("="c)(1).Replace("""", "")
 
     End Function
@@ -208,8 +207,7 @@ Public Class clsWeather
         Dim indx = w.IndexOf("high")
         Dim tmp = w.Substring(indx)
         Dim indxSpace As Integer = tmp.IndexOf(" ")
-        Dim s As String = tmp.Substring(0, indxSpace)
-        hi_str = s
+        hi_str = tmp.Substring(0, indxSpace)
         Return hi_str.Split("="c)(1).Replace("""", "")
 
     End Function
@@ -222,8 +220,7 @@ Public Class clsWeather
         Dim indx = w.IndexOf("day")
         Dim tmp = w.Substring(indx)
         Dim indxSpace As Integer = tmp.IndexOf(" ")
-        Dim s As String = tmp.Substring(0, indxSpace)
-        day_str = s
+        day_str = tmp.Substring(0, indxSpace)
         Return FormatString(day_str.Split("="c)(1).Replace("""", ""))
 
     End Function
@@ -236,8 +233,7 @@ Public Class clsWeather
         Dim indx = w.IndexOf("text")
         Dim tmp = w.Substring(indx)
         Dim indxQuote As Integer = tmp.IndexOf("""", tmp.IndexOf("""") + 1)
-        Dim s As String = tmp.Substring(0, indxQuote)
-        weather_case = s
+        weather_case = tmp.Substring(0, indxQuote)
         Return FormatString(weather_case.Split("="c)(1).Replace("""", ""))
 
     End Function
@@ -249,8 +245,7 @@ Public Class clsWeather
         Dim indx = w.IndexOf("speed")
         Dim tmp = w.Substring(indx)
         Dim indxSpace As Integer = tmp.IndexOf(" ")
-        Dim s As String = tmp.Substring(0, indxSpace)
-        wind_str = s
+        wind_str = tmp.Substring(0, indxSpace)
         Return FormatString(wind_str.Split("="c)(1).Replace("""", ""))
 
     End Function
@@ -263,8 +258,7 @@ Public Class clsWeather
         ' The value ends before " am", and "am" is appended again, so sunrise="6:45 am" gives
         ' "6:45am". Without " am", Substring throws.
         Dim indxSpace As Integer = tmp.IndexOf(" am")
-        Dim s As String = tmp.Substring(0, indxSpace)
-        sunrise_str = s
+        sunrise_str = tmp.Substring(0, indxSpace)
         Return FormatString(sunrise_str.Split("="c)(1).Replace("""", "")) & "am"
 
     End Function
@@ -276,8 +270,7 @@ Public Class clsWeather
         Dim tmp = w.Substring(indx)
         ' Same as Sunrise, with " pm": sunset="7:30 pm" gives "7:30pm".
         Dim indxSpace As Integer = tmp.IndexOf(" pm")
-        Dim s As String = tmp.Substring(0, indxSpace)
-        sunset_str = s
+        sunset_str = tmp.Substring(0, indxSpace)
         Return FormatString(sunset_str.Split("="c)(1).Replace("""", "")) & "pm"
 
     End Function
