@@ -134,12 +134,10 @@ Public Class clsWeather
         str = "http://xml.weather.yahoo.com/forecastrss?p=" + p + "&u=" + U
         Try
             xmldoc.Load(str)
-            str = xmldoc.OuterXml
             FullTextXML = xmldoc.OuterXml
 
-            PartTextXML = GetStr(str)
+            PartTextXML = GetStr(FullTextXML)
         Catch ex As Exception
-            str = "null"
             FullTextXML = "null"
             ' Any load or parse failure surfaces only as this generic exception; the original
             ' cause is dropped.
